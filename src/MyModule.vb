@@ -55,13 +55,13 @@ Module MyModule
                     sType = iDR.GetFieldType(i)
 
                     If sType.Name = "String" Then
-                        Console.Write(iDR.GetValue(i) + "")
+                        Console.Write(iDR.GetValue(i))
                     ElseIf sType.Name = "Int32" Then
-                        Console.Write(iDR.GetInt32(i).ToString + "")
+                        Console.Write(iDR.GetInt32(i).ToString)
                     ElseIf sType.Name = "DateTime" Then
-                        Console.Write(iDR.GetDateTime(i).ToString + "")
+                        Console.Write(iDR.GetDateTime(i).ToString)
                     Else
-                        Console.Write(iDR.GetValue(i).ToString + "")
+                        Console.Write(iDR.GetValue(i).ToString)
                     End If
                 Else
                     Console.Write("")
